@@ -152,7 +152,7 @@ Public Class FormMain
         Dim fc As New System.Drawing.Text.PrivateFontCollection()
         'アプリケーション内のフォントを追加
         fc.AddFontFile(Application.StartupPath & "\Parts\" & BaseFontName)
-        MyFont = New Font(fc.Families(0), 13)
+        MyFont = New Font(fc.Families(0).Name, 13)
         fc.Dispose()
 
         'diff position values
@@ -432,7 +432,7 @@ L0:
         fc.AddFontFile(Application.StartupPath & "\Parts\" & BaseFontName)
 
         '文字表示
-        MyFont = New Font(fc.Families(0), 12.5F)
+        MyFont = New Font(fc.Families(0).Name, 12.5F)
 
         Dim MyFont2 As New Font("メイリオ", RP)
 
@@ -551,7 +551,7 @@ L0:
         fc.AddFontFile(Application.StartupPath & "\Parts\" & BaseFontName)
 
         '文字表示
-        MyFont = New Font(fc.Families(0), 12.5F)
+        MyFont = New Font(fc.Families(0).Name, 12.5F)
 
         Dim MyFont2 As New Font("メイリオ", StdHeight)
 
