@@ -1084,7 +1084,7 @@ L0:
             Message = Message.Replace("\", PlusMinus)
             Message = Message.Replace("*", MltSign)
             Message = Message.Replace("r", "√")
-            Msg = Message & Chr(12288) & "は、まちがいです。"
+            Msg = Message & ChrW(12288) & "は、まちがいです。"
         End If
         ' OwnerDraw hands the painting of the message to ToolTip1_Draw.
         ToolTip1.OwnerDraw = True
