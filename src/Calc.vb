@@ -199,9 +199,9 @@ Public Class Calc
                 i += 1
             Loop Until 1 < i
             Dim Sym As String
-            ' A "-" in either factor makes the result negative. The radicands are read without
-            ' signs.
-            If -1 <> Array.FindIndex(Num, Function(s) s.Contains("-")) Then Sym = "-" Else Sym = ""
+            ' A "-" in exactly one factor makes the result negative. The radicands are read
+            ' without signs.
+            If 1 = Num.Count(Function(s) s.Contains("-")) Then Sym = "-" Else Sym = ""
             ' InRoot reads only the digits after "r", so a coefficient before "r" is not part of
             ' the product: r3*r2 gives 6.
             Dim N1 As Integer = InRoot(Num(0)) : Dim N2 As Integer = InRoot(Num(1)) : Dim Root As Integer = N1 * N2
@@ -220,7 +220,7 @@ Public Class Calc
                 i += 1
             Loop Until 1 < i
             Dim Sym As String
-            If -1 <> Array.FindIndex(Num, Function(s) s.Contains("-")) Then Sym = "-" Else Sym = ""
+            If 1 = Num.Count(Function(s) s.Contains("-")) Then Sym = "-" Else Sym = ""
             ' Integer division, so N1 must be a multiple of N2 for the result to be the exact
             ' quotient: r6|r3 gives r2.
             Dim N1 As Integer = InRoot(Num(0)) : Dim N2 As Integer = InRoot(Num(1)) : Dim Root As Integer = N1 \ N2
@@ -265,11 +265,11 @@ Public Class Calc
             ' After this, Root1 and Root2 hold the cofactors. For r6*r10, N1 = 2, Root1 = 3 and
             ' Root2 = 5, giving "r[2*3]*r[2*5]" and then "2r15".
             Dim N1 As Integer = GCD(Root1, Root2) : Root1 = Root1 \ N1 : Root2 = Root2 \ N1
-            Fm = "r[" & N1 & "*" & Root1 & "]" & "*r[" & N1 & "*" & Root2 & "]"
+            Fm = RMake(n(out1) & "r[" & N1 & "*" & Root1 & "]" & "*" & n(Out2) & "r[" & N1 & "*" & Root2 & "]")
             RightAns.Add(Fm)
             Msg.Add("") : Advice.Add("最大公約数が根号の外に出て、残りの数の積が根号の中になります。" & vbCr & "例  r[2*3]*r[2*5]=r[2*3*2*5]" &
                                      vbCr & EqSp & "=r[2²*15]" & vbCr & EqSp & "=2r15")
-            Fm = n(N1) & r(Root1 * Root2) : RightAns.Add(Fm)
+            Fm = n(out1 * Out2 * N1) & r(Root1 * Root2) : RightAns.Add(Fm)
             Msg.Add("答 " & Fm) : RightAns.Add("end")
         ElseIf True = (False = (out1 = 1 OrElse Out2 = 1)) Then
             '根号内の数が互いに素かつどちらの無理数にも有理数の項がある場合の処理です。
@@ -285,17 +285,17 @@ Public Class Calc
                 ' Example r12*r5: n1 = 2 and n2 = 3, giving "2r3*r5" and then "2r15".
                 Dim n1 As Integer = GetSquareFactor(Root1)
                 Dim n2 As Integer = Root1 \ (n1 * n1)
-                Fm = n(n1) & r(n2) & "*" & r(Root2) : RightAns.Add(Fm)
+                Fm = RMake(n(out1 * n1) & r(n2) & "*" & n(Out2) & r(Root2)) : RightAns.Add(Fm)
                 Msg.Add("") : Advice.Add("根号内の数を計算します。" & vbCr & "例  2r3*r5=2r15")
-                Fm = n(n1) & r(n2 * Root2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
+                Fm = n(out1 * Out2 * n1) & r(n2 * Root2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
             Else
                 '今度は後方にある無理数が平方因数をふくんでいる場合です。
                 Advice.Add("後方の無理数の平方因数を外に出します。" & vbCr & "例  r5*ór12ð=r5*ór[2²*3]ð" & vbCr & EqSp & "=r5*ó2r3")
                 Dim n1 As Integer = GetSquareFactor(Root2)
                 Dim n2 As Integer = Root2 \ (n1 * n1)
-                Fm = r(Root1) & "*" & n(n1) & r(n2) : RightAns.Add(Fm)
+                Fm = RMake(n(out1) & r(Root1) & "*" & n(Out2 * n1) & r(n2)) : RightAns.Add(Fm)
                 Msg.Add("") : Advice.Add("根号内の数を計算します。" & vbCr & "例  r5*2r3=2r15")
-                Fm = n(n1) & r(Root1 * n2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
+                Fm = n(out1 * Out2 * n1) & r(Root1 * n2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
             End If
         ElseIf True = ((GCD(Root1, Root2) = Math.Min(Root1, Root2) AndAlso (False = IsSquareNumber(Root1 * Root2))) AndAlso (False = IsSquareFactor(Root1) AndAlso
                                                                                                                      False = IsSquareFactor(Root2))) Then
@@ -305,20 +305,20 @@ Public Class Calc
                            vbCr & "例  r2*r6=r2*r[2*3]")
                 ' Example r2*r6: n1 = 2 and n2 = 3, giving "r2*r[2*3]".
                 Dim n1 As Integer = Root1 : Dim n2 As Integer = Root2 \ Root1
-                Fm = r(Root1) & "*r[" & n1 & "*" & n2 & "]" : RightAns.Add(Fm)
+                Fm = RMake(n(out1) & r(Root1) & "*" & n(Out2) & "r[" & n1 & "*" & n2 & "]") : RightAns.Add(Fm)
                 Msg.Add("") : Advice.Add("無理数内の共通の数が外に、残りの数が根号内の数になります。" & vbCr & "例  r2*r[2*3]=r[2²*3]" & vbCr &
                 EqSp & "=2r3")
                 ' The shared radicand becomes the whole coefficient, since rX*rX = X: r2*r6 gives
                 ' "2r3".
-                Fm = Root1 & r(n2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
+                Fm = n(out1 * Out2 * Root1) & r(n2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
             Else
                 Advice.Add("先頭の無理数の、根号内の数が後方の無理数の、根号内の数の倍数になっていることに着目し、次のようにします。" &
                            vbCr & "例  r6*r2=r[2*3]*r2")
                 Dim n1 As Integer = Root2 : Dim n2 As Integer = Root1 \ Root2
-                Fm = "r[" & n1 & "*" & n2 & "]" & "*r" & Root2 : RightAns.Add(Fm)
+                Fm = RMake(n(out1) & "r[" & n1 & "*" & n2 & "]" & "*" & n(Out2) & "r" & Root2) : RightAns.Add(Fm)
                 Msg.Add("") : Advice.Add("無理数内の共通の数が外に、残りの数が根号内の数になります。" & vbCr & "例  r[2*3]*r2=r[2²*3]" & vbCr &
                 EqSp & "=2r3")
-                Fm = Root2 & r(n2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
+                Fm = n(out1 * Out2 * Root2) & r(n2) : RightAns.Add(Fm) : Msg.Add("答 " & Fm) : RightAns.Add("end")
             End If
         End If
 
@@ -464,7 +464,7 @@ Public Class Calc
             ' Example r8|r18 becomes 2r2|3r2, then 2r2/3r2, and the equal radicands leave "2/3".
             If r1 = r2 Then '分子と分母の無理数が同じになる場合。
                 Msg.Add("") : Advice.Add("分子、分母の無理数を約分します。" & vbCr & "例  [4ór6ð]/[3ór6ð]=4/3")
-                Fm = n(o1) & "/" & n(o2) : Fm = RMake(Fm) : RightAns.Add(Fm)
+                Fm = n(o1 \ GCD(o1, o2)) & "/" & n(o2 \ GCD(o1, o2)) : Fm = RMake(Fm) : RightAns.Add(Fm)
             Else '分母の有理化をしていない場合。
                 ' Solve5 appends to the same lists, including its own problem line, answer and
                 ' "end". Its problem line is blanked so the problem shows once, and Exit Sub keeps
@@ -566,12 +566,12 @@ Public Class Calc
                 Advice.Add("平方因数を根号の外に出します。" & vbCr & "例  òr72ð+ór8ð=ò6r2ð+ó2r2")
                 Dim Show() As String = RTakeApart(Fm) : Dim Term1 As String = Show(0) : Dim Term2 As String = Show(1)
                 If True = IsSquareFactor(InRoot(Term1)) Then
-                    ' With coefficient 1, i is the square factor and Rest what stays inside: "r72"
-                    ' gives i = 6 and Rest = 2.
-                    Dim i As Integer = OutRoot(Term1) * GetSquareFactor(InRoot(Term1)) : Dim Rest As Integer = InRoot(Term1) \ (i * i) : Term1 = n(i) & r(Rest)
+                    ' i is the coefficient times the square factor and Rest what stays inside:
+                    ' "r72" gives i = 6 and Rest = 2, and "2r8" gives i = 4 and Rest = 2.
+                    Dim i As Integer = OutRoot(Term1) * GetSquareFactor(InRoot(Term1)) : Dim Rest As Integer = InRoot(Term1) \ CInt(GetSquareFactor(InRoot(Term1)) ^ 2) : Term1 = n(i) & r(Rest)
                 End If
                 If True = IsSquareFactor(InRoot(Term2)) Then
-                    Dim i As Integer = OutRoot(Term2) * GetSquareFactor(InRoot(Term2)) : Dim Rest As Integer = InRoot(Term2) \ (i * i)
+                    Dim i As Integer = OutRoot(Term2) * GetSquareFactor(InRoot(Term2)) : Dim Rest As Integer = InRoot(Term2) \ CInt(GetSquareFactor(InRoot(Term2)) ^ 2)
                     ' The first term needs no "+" because RMake strips a leading sign anyway.
                     ' Later terms need it as a separator.
                     If i > 0 Then Term2 = "+" & n(i) & r(Rest) Else Term2 = n(i) & r(Rest)
@@ -587,14 +587,14 @@ Public Class Calc
                 Advice.Add("平方因数を根号の外に出します。" & vbCr & "例  òr72ð+ór8ð-ôr18ð=ò6r2ð+ó2r2ð-ô3r2")
                 Dim Show() As String = RTakeApart(Fm) : Dim Term1 As String = Show(0) : Dim Term2 As String = Show(1) : Dim Term3 As String = Show(2)
                 If True = IsSquareFactor(InRoot(Term1)) Then
-                    Dim i As Integer = OutRoot(Term1) * GetSquareFactor(InRoot(Term1)) : Dim Rest As Integer = InRoot(Term1) \ (i * i) : Term1 = n(i) & r(Rest)
+                    Dim i As Integer = OutRoot(Term1) * GetSquareFactor(InRoot(Term1)) : Dim Rest As Integer = InRoot(Term1) \ CInt(GetSquareFactor(InRoot(Term1)) ^ 2) : Term1 = n(i) & r(Rest)
                 End If
                 If True = IsSquareFactor(InRoot(Term2)) Then
-                    Dim i As Integer = OutRoot(Term2) * GetSquareFactor(InRoot(Term2)) : Dim Rest As Integer = InRoot(Term2) \ (i * i)
+                    Dim i As Integer = OutRoot(Term2) * GetSquareFactor(InRoot(Term2)) : Dim Rest As Integer = InRoot(Term2) \ CInt(GetSquareFactor(InRoot(Term2)) ^ 2)
                     If i > 0 Then Term2 = "+" & n(i) & r(Rest) Else Term2 = n(i) & r(Rest)
                 End If
                 If True = IsSquareFactor(InRoot(Term3)) Then
-                    Dim i As Integer = OutRoot(Term3) * GetSquareFactor(InRoot(Term3)) : Dim Rest As Integer = InRoot(Term3) \ (i * i)
+                    Dim i As Integer = OutRoot(Term3) * GetSquareFactor(InRoot(Term3)) : Dim Rest As Integer = InRoot(Term3) \ CInt(GetSquareFactor(InRoot(Term3)) ^ 2)
                     If i > 0 Then Term3 = "+" & n(i) & r(Rest) Else Term3 = n(i) & r(Rest)
                 End If
                 Fm = Term1 & Term2 & Term3 : Fm = RMake(Fm) : RightAns.Add(Fm)
@@ -758,9 +758,10 @@ Public Class Calc
             Dim Kouhou As String() = RTakeApart(KHead) : Dim Zenhou As String() = RTakeApart(Bhead)
             ' Terms from RTakeApart carry an explicit sign and coefficient, such as "+1r2", which
             ' is the form RMlt returns too, so string comparison can match equal terms. Different
-            ' first and second terms take the four-product route. Equal first terms use formula 1,
-            ' or formula 4 when the second terms are opposites.
-            If (True = (Kouhou(0) <> Zenhou(0) AndAlso Kouhou(1) <> Zenhou(1))) Then
+            ' first terms, or second terms of which only one is a radical, take the four-product
+            ' route. Other equal first terms use formula 1, or formula 4 when the second terms are
+            ' opposites.
+            If (True = (Kouhou(0) <> Zenhou(0) OrElse Kouhou(1).Contains("r") <> Zenhou(1).Contains("r"))) Then
                 Advice.Add("前から順にかけていきます。" & vbCr & "例  (r2-3)(2r2-2)" & vbCr & "　 =r2*2r2-r2*2-3*2r2+3*2")
                 ' MltState only writes each product with its sign, and RMlt below evaluates it:
                 ' "+1r2" times "+2r2" shows as "+1r2*2r2" and then becomes "+4".

@@ -10,6 +10,11 @@ Public Class CalcTests
     <InlineData(8, "r6(-r6+r30)", "-r6*r6+r6*r30,-6+6r5")>
     <InlineData(9, "(r3-1)(r3+2)", "3+r3-2,1+r3")>
     <InlineData(10, "(r5-r2)²+r5(r5-r2)", "5-2r10+2+5-r10,12-3r10")>
+    <InlineData(2, "(-r2)*(-r8)", "r16,4")>
+    <InlineData(4, "2r6*3r10", "2r[2*3]*3r[2*5],12r15")>
+    <InlineData(6, "r8|r32", "2r2|4r2,2r2/4r2,1/2")>
+    <InlineData(7, "2r8+r2", "4r2+r2,5r2")>
+    <InlineData(9, "(r2+3)(2r2+3)", "r2*2r2+r2*3+3*2r2+3*3,4+3r2+6r2+9,13+9r2")>
     Sub EachStageSolvesStepByStepToItsAnswer(stage As Integer, question As String, steps As String)
         Dim c As New Calc(stage, question)
         Dim expected = steps.Split(","c)
