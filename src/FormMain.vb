@@ -97,6 +97,7 @@ Public Class FormMain
         Me.Top = My.Settings.Top
 
         GetQuestion()
+        If Me.IsDisposed Then Exit Sub
 
         'ステータスバー
         Me.Text = Me.Text & Space(5) & "ステージ" & StageName
@@ -329,6 +330,7 @@ Public Class FormMain
         ' Any failure in the solver or the conversion jumps to L0. The question button then stays
         ' disabled until a new stage is chosen, because GetQuestion runs LargeReset again.
         On Error GoTo L0
+        Permit = True
 
         '解法クラス
         Dim c = New Calc(Stage, Fm)
@@ -517,6 +519,7 @@ L0:
         ' MyFont is reloaded at the top of each paint and disposed here, so it is only valid
         ' inside this handler.
         MyFont.Dispose()
+        MyFont2.Dispose()
 
     End Sub
 
@@ -618,6 +621,7 @@ L0:
         fc.Dispose()
 
         MyFont.Dispose()
+        MyFont2.Dispose()
 
     End Sub
 
@@ -646,10 +650,10 @@ L0:
 
                 Dim CSin As Single = CSng(w3(3))
 
-                If CSin > WorldWidth Then
+                If CSin + 28.6F > WorldWidth Then
 
                     ' The width is a word's start x plus 28.6 for the word itself, e.g. x = 200
-                    ' gives 228.6. The comparison is made against this padded value.
+                    ' gives 228.6. The comparison is made against this padded value too.
                     WorldWidth = CSng(w3(3)) + 28.6F
 
                 End If
@@ -765,6 +769,7 @@ L0:
         Dim MyQuestion As String = Question.Item(QuestionNumber) '問題取得
 
         Main(MyQuestion) '文字変数（問題・解法・答等）格納
+        If Permit = False Then Exit Sub
 
         ' Msg(0) must hold the question and the first line separated by a carriage return. Without
         ' one, index 1 does not exist.
@@ -865,6 +870,7 @@ L0:
             SetHSBProcess()
 
             Odr += 1
+            ThreeTimesIncorrectCount = 0
 
             ' RightAns ends with the marker "end" and Odr indexes the current step. Reaching "end"
             ' means every step is done, and EndHandling then shows Msg at that index as the
@@ -1475,18 +1481,20 @@ L0:
 
         ' A fresh bitmap one pixel smaller than the pad wipes all strokes. GrNote must be rebuilt
         ' from it, or drawing would go to the old image.
+        Dim OldCanvas As Bitmap = NoteCanvas : Dim OldGrNote As Graphics = GrNote
         NoteCanvas = New Bitmap(PicNote.Width - 1, PicNote.Height - 1)
 
         PicNote.Image = NoteCanvas
 
         GrNote = Graphics.FromImage(PicNote.Image)
+        OldGrNote?.Dispose() : OldCanvas?.Dispose()
 
     End Sub
 
     Private Sub Form1_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing
 
-        NoteCanvas.Dispose()
-        GrNote.Dispose()
+        NoteCanvas?.Dispose()
+        GrNote?.Dispose()
 
     End Sub
 

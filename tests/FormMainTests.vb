@@ -215,5 +215,33 @@ Public Class FormMainTests
         main.BtnSetQuestion.PerformClick()
         Assert.Equal("申し訳ありません。エラーです。" & vbCrLf & "連絡をお願いします。", message())
         Assert.False(main.BtnSetQuestion.Enabled)
+        Assert.Empty(Steps())
+    End Sub
+
+    <Fact>
+    Sub TwoWrongTriesOnAStepDoNotCountTowardsTheNextStep()
+        main = OpenMain(5, 3)
+        Field(Of List(Of String))(main, "Question")(0) = "3/r3"
+        main.BtnSetQuestion.PerformClick()
+        Judge("1")
+        Judge("1")
+        Judge(RightAnswer())
+        main.BtnNext.PerformClick()
+        Judge("1")
+        Assert.Equal("  =~~~~~", Steps.Last)
+    End Sub
+
+    <Fact>
+    Sub ClosingTheStageDialogAtStartClosesTheMainWindow()
+        MyProject.Forms.FormMain = Nothing
+        Answer(Of FormStart)(Sub(f) f.Close())
+        Dim errors As New List(Of Exception)
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
+        AddHandler Windows.Forms.Application.ThreadException, onError
+        main = MyProject.Forms.FormMain
+        main.Show()
+        RemoveHandler Windows.Forms.Application.ThreadException, onError
+        Assert.Empty(errors)
+        Assert.True(main.IsDisposed)
     End Sub
 End Class
