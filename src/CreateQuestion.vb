@@ -371,6 +371,7 @@ Public Class CreateQuestion
                 End If
             Next
         Next
+        TList = TList.Distinct().ToList()
         IndexValue = 0
         ' Values below 30 are 8, 12, 18, 20, 24, 27 and 28. 30 itself has no square factor, so it
         ' never appears.
@@ -855,8 +856,8 @@ Public Class CreateQuestion
         Quest = RMake(Quest)
         Result.Add(Quest)
         N5 = TList(cRnd.Next(TList.Length))
-        ' TN5 starts at 2 and is redrawn only while it equals N5, so it is 2 whenever N5 is not.
-        Dim TN5 As Integer = 2
+        ' TN5 starts at N5 and is redrawn until it differs from it.
+        Dim TN5 As Integer = N5
         Do While TN5 = N5
             TN5 = TList(cRnd.Next(TList.Length))
         Loop

@@ -118,16 +118,17 @@ Public Class FormQuestionList
                 e.Graphics.DrawString(aStr, uF, myBrush, x, y)
                 ' Only start positions are tracked, plus twice the offset, so a piece starting at
                 ' x 310 gives 320.
-                If x > DcMaxWidth Then
+                If CInt(x) + CInt(XO) * 2 > DcMaxWidth Then
                     DcMaxWidth = CInt(x) + CInt(XO) * 2
                 End If
-                If y > DcMaxHeight Then
+                If CInt(y) + CInt(YO) * 2 > DcMaxHeight Then
                     DcMaxHeight = CInt(y) + CInt(YO) * 2
                 End If
             Next
         Next
         myFontCollection.Dispose()
         MyFont.Dispose()
+        DFont.Dispose()
         Dim dp As Integer = 12
         With Me.PicQuestionList
             .Location = New Point(dp, dp)
