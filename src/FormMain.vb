@@ -28,8 +28,6 @@ Public Class FormMain
     Private Const EqSpClear As String = "!" '数式の=部分および=で比較される前の部分をクリア
     Private Const RP As Single = 10 'RightMargin, BottomMargin
 
-    Private EqSpPitch As Single = 0
-    Dim YL As Single = RP
     Private ProcessData As New List(Of String)
     '文字表示フォント
     Private Const MyF = "MyF"
@@ -40,7 +38,7 @@ Public Class FormMain
     Private MyFont As Font
 
     '解法　文字表示
-    Private Const PlusMinus As String = "±" ' ChrW(12261)
+    Private Const PlusMinus As String = "±" ' ChrW(177)
     Private Const DivSign As String = "÷" ' ChrW(247)
     Private Const MltSign As String = "×" ' ChrW(215)
 
@@ -57,7 +55,6 @@ Public Class FormMain
     Private MaxOY As Single
     Private MaxOX As Single
     Private MouseValue As Integer
-    Private WorldWidth As Single
 
     Private Question As New List(Of String)
     Private QuestionCount As Integer
@@ -81,13 +78,11 @@ Public Class FormMain
     '正解を示すライン
     Private KotaeLineMeasure As Single
     Private KotaeLineYL As Single
-    Private KotaeStart As Integer = 5
     Private Permit As Boolean = True
-    Private Q As Integer = 0
 
     Public Declare Function SetFocus Lib "user32" (ByVal hWnd As System.IntPtr) As Integer
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' The form stays hidden while FormStart asks for a stage. A Cancel there closes the form
         ' from inside this handler.
@@ -121,11 +116,10 @@ Public Class FormMain
                 '変数格納
                 Dim ansNumber As Integer = .QuestionCount
                 Stage = .Stage
-                Dim MyStage As Integer = Stage
                 StageName = .StageName
 
                 '解答数
-                Dim q = New CreateQuestion(MyStage, ansNumber)
+                Dim q = New CreateQuestion(Stage, ansNumber)
 
                 Question = q.ResultQuestion
 
@@ -147,7 +141,7 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub FormMain_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         'フォント設定
         Dim fc As New System.Drawing.Text.PrivateFontCollection()
@@ -350,26 +344,26 @@ Public Class FormMain
             ' The solver writes "\", "|" and "*" for ±, ÷ and ×. All three arrays get the same
             ' mapping, so RightAns stays comparable with what the keypress handler puts in the
             ' textbox.
-            val = val.Replace("\", "±")
-            val = val.Replace("|", "÷")
-            val = val.Replace("*", "×")
+            val = val.Replace("\", PlusMinus)
+            val = val.Replace("|", DivSign)
+            val = val.Replace("*", MltSign)
             Msg(i) = val
 
         Next
 
         For i As Integer = 0 To Adv.Length - 1
             Dim val As String = Adv(i)
-            val = val.Replace("\", "±")
-            val = val.Replace("|", "÷")
-            val = val.Replace("*", "×")
+            val = val.Replace("\", PlusMinus)
+            val = val.Replace("|", DivSign)
+            val = val.Replace("*", MltSign)
             Adv(i) = val
         Next
 
         For i As Integer = 0 To RightAns.Length - 1
             Dim val As String = RightAns(i)
-            val = val.Replace("\", "±")
-            val = val.Replace("|", "÷")
-            val = val.Replace("*", "×")
+            val = val.Replace("\", PlusMinus)
+            val = val.Replace("|", DivSign)
+            val = val.Replace("*", MltSign)
             RightAns(i) = val
         Next
 
@@ -465,32 +459,30 @@ L0:
                 Dim cf As String = w2(2)
                 Dim bc As Brush = Brushes.Black
 
-                ' These literal characters are the Blk to Yel constants, and an unknown code
-                ' leaves the word black. Changing a constant needs the same change here and in
-                ' PicAdvice_Paint.
+                ' An unknown code leaves the word black.
                 Select Case cf
 
-                    Case "ð"
+                    Case Blk
 
                         bc = Brushes.Black
 
-                    Case "ñ"
+                    Case Gry
 
                         bc = Brushes.Gray
 
-                    Case "ò"
+                    Case Blu
 
                         bc = Brushes.Blue
 
-                    Case "ó"
+                    Case Red
 
                         bc = Brushes.Crimson
 
-                    Case "ô"
+                    Case Grn
 
                         bc = Brushes.LimeGreen
 
-                    Case "õ"
+                    Case Yel
 
                         bc = Brushes.Yellow
 
@@ -584,27 +576,27 @@ L0:
 
                 Select Case cf
 
-                    Case "ð"
+                    Case Blk
 
                         bc = Brushes.Black
 
-                    Case "ñ"
+                    Case Gry
 
                         bc = Brushes.Gray
 
-                    Case "ò"
+                    Case Blu
 
                         bc = Brushes.Blue
 
-                    Case "ó"
+                    Case Red
 
                         bc = Brushes.Crimson
 
-                    Case "ô"
+                    Case Grn
 
                         bc = Brushes.LimeGreen
 
-                    Case "õ"
+                    Case Yel
 
                         bc = Brushes.Yellow
 
@@ -632,8 +624,6 @@ L0:
         ' Takes the last word of the last line as the lowest point and adds LFH + LFU + RP = 11 +
         ' 22 + 10. For example y = 200 gives a height of 243.
         GetWorldHeight = CSng(w2(4)) + LFH + LFU + RP
-
-        GetWorldHeight = GetWorldHeight
 
     End Function
     Private Function GetWorldWidth(data As List(Of String)) As Single
@@ -729,11 +719,11 @@ L0:
 
             ' One wheel notch moves five bar units, and the result is clamped to the bar range
             ' below.
-            MouseValue -= +5
+            MouseValue -= 5
 
         Else
 
-            MouseValue += +5
+            MouseValue += 5
 
         End If
 
@@ -1332,8 +1322,6 @@ L0:
 
         End If
 
-        Asterisk = Asterisk
-
     End Function
 
     Private Sub 問題一覧LToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 問題一覧LToolStripMenuItem.Click
@@ -1370,11 +1358,11 @@ L0:
         ' The keyboard receives "left,top" so it opens next to the right edge of this form.
         Dim ParamAll As String = LeftVal & "," & TopVal
 
-        Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(System.Windows.Forms.Application.StartupPath & "\Parts\SKSqRt.exe", ParamAll)
+        System.Diagnostics.Process.Start(System.Windows.Forms.Application.StartupPath & "\Parts\SKSqRt.exe", ParamAll)
 
     End Sub
 
-    Private Sub Form1_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
+    Private Sub FormMain_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
 
         ' Stored for Load and Shown, which place the form here next time.
         My.Settings.Left = Me.Left
@@ -1419,7 +1407,7 @@ L0:
 
     Private Sub 操作説明MToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 操作説明MToolStripMenuItem.Click
 
-        Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(System.Windows.Forms.Application.StartupPath & "\Parts\" & "平方根指南操作説明書.pdf")
+        System.Diagnostics.Process.Start(System.Windows.Forms.Application.StartupPath & "\Parts\" & "平方根指南操作説明書.pdf")
 
     End Sub
 
@@ -1491,7 +1479,7 @@ L0:
 
     End Sub
 
-    Private Sub Form1_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub FormMain_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing
 
         NoteCanvas?.Dispose()
         GrNote?.Dispose()
