@@ -16,15 +16,12 @@ Public Class Form2
 
         'テストなので50問
         For i = 0 To 49
-            Dim kome As New CreateQuestion(Stage, 100)
+            Dim creator As New CreateQuestion(Stage, 100)
             Dim Qlist As List(Of String)
-            Qlist = kome.ResultQuestion()
+            Qlist = creator.ResultQuestion()
 
             For Each v As String In Qlist
-                Dim muri As String = v
-                Dim keisan As New Calc(Stage, muri)
-                Dim sys As List(Of String) = keisan.ResultMsg()
-                Dim adv As List(Of String) = keisan.ResultAdvice()
+                Dim keisan As New Calc(Stage, v)
                 Dim ans As List(Of String) = keisan.ResultRightAns()
 
                 For Each Ansステップ As String In ans

@@ -82,18 +82,18 @@ Public Class FormQuestionList
             ' question text must not contain "#" or "@".
             Dim ColData() As String = aLine.Split("#"c)
             For Each aCol As String In ColData
-                Dim ABC() As String = aCol.Split("@"c)
-                Dim aStr As String = ABC(0)
+                Dim Items() As String = aCol.Split("@"c)
+                Dim aStr As String = Items(0)
 
                 Dim uF As Font
-                Dim aName As String = ABC(1)
+                Dim aName As String = Items(1)
                 If aName = MyF Then
                     uF = MyFont
                 Else
                     uF = DFont
                 End If
 
-                Dim aColor As String = ABC(2)
+                Dim aColor As String = Items(2)
                 ' An unknown colour code falls back to black.
                 Dim myBrush As Brush = Brushes.Black
                 Select Case aColor
@@ -112,8 +112,8 @@ Public Class FormQuestionList
                 End Select
 
                 Dim x, y As Single
-                x = XO + CSng(ABC(3))
-                y = YO + CSng(ABC(4))
+                x = XO + CSng(Items(3))
+                y = YO + CSng(Items(4))
                 e.Graphics.SmoothingMode = SmoothingMode.HighQuality 'jaggyを減らす
                 e.Graphics.DrawString(aStr, uF, myBrush, x, y)
                 ' Only start positions are tracked, plus twice the offset, so a piece starting at

@@ -61,11 +61,9 @@ Public Class FormStart
 
     End Sub
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles BtnOK.Click
-        Dim key As String
         'ステージ
         For Each rb As RadioButton In GbStage.Controls
             If rb.Checked Then
-                key = rb.Name
                 ' Stripping the letters leaves the stage number, e.g. "rbStage10" gives "10",
                 ' which becomes an Integer. The button names must keep ending in their number.
                 Stage = System.Text.RegularExpressions.Regex.Replace(rb.Name, "[a-zA-z]", "")
