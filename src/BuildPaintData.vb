@@ -796,9 +796,9 @@ Public Class BuildPaintData
         ' the last earlier row that had one. With "=" drawn at x 90, EqSpPitch is 80, and "&" at
         ' the row start moves the next character to 90.
         If Pgt.Contains("=") Then '＝記号が含まれる場合、EqSpPitchに＝までの幅をセットする
-            Dim Peces() As String = Pgt.Split("#"c)
-            SLoc = Array.FindIndex(Peces, Function(s As String) s.Contains("="))
-            Dim Data_Str() As String = Peces(SLoc).Split("@"c)
+            Dim Pieces() As String = Pgt.Split("#"c)
+            SLoc = Array.FindIndex(Pieces, Function(s As String) s.Contains("="))
+            Dim Data_Str() As String = Pieces(SLoc).Split("@"c)
             EqSpPitch = CSng(Data_Str(3)) - Pm0
         End If
         Return Pgt

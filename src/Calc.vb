@@ -156,8 +156,6 @@ Public Class Calc
                 ' Same scaling as for decimal roots: "-r0.49" becomes "0.49", then 49, then 7, and
                 ' finally "-0.7".
                 Ans = Ans.Replace("r", "") : Ans = CStr(100 * CSng(Ans)) : Ans = CStr(Math.Sqrt(CInt(Ans))) : Ans = CStr(CInt(Ans) / 10) : Ans = Sym & Ans
-                Dim s2 As String = NoSym.Replace("r", "")
-                s2 = s2.Replace("-", "")
                 Advice.Add("小数点の位置に注意してください。")
             ElseIf True = NoSym.Contains("(") Then
                 Ans = NoSym

@@ -4,12 +4,11 @@
 ''' fraction and "²" is a square. Everything is generated in the constructor.
 ''' </summary>
 Public Class CreateQuestion
-    Private dtNow As DateTime = DateTime.Now
     ''' <summary>
     ''' The seed is only the millisecond part of the current time (0 to 999). Instances whose
     ''' creation times share that value draw identical exercises.
     ''' </summary>
-    Private cRnd As New Random(dtNow.Millisecond)
+    Private cRnd As New Random(DateTime.Now.Millisecond)
     Private Question As List(Of String)
     Private QC As Integer
     ''' <summary>
