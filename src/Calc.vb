@@ -1266,7 +1266,6 @@ Public Class Calc
         For n As Integer = 1 To Start
             If 0 = N1 Mod n And 0 = N2 Mod n Then i = n
         Next
-        i = i
         Return i
     End Function
 
@@ -1291,7 +1290,6 @@ Public Class Calc
         Else
             i = 1
         End If
-        i = i
         Return i
     End Function
 
@@ -1308,7 +1306,6 @@ Public Class Calc
         Else
             i = CInt(RootNumber.Substring(0, Point))
         End If
-        i = i
         Return i
     End Function
 
@@ -1393,7 +1390,6 @@ Public Class Calc
         If 0 < OutAns Then Ans = "+" & Ans '正で符号が省略されている。
         ' Positive results start with "+", and negative ones start with "-" from n(), so results
         ' can be joined into an expression directly.
-        Ans = Ans
         Return Ans
     End Function
 
@@ -1433,7 +1429,6 @@ Public Class Calc
         '整形
         If 1 = RAns Then Ans = n(OutAns) & Sym Else Ans = n(OutAns) & Sym & "/" & n(RAns)
         If False = Ans.StartsWith("-") Then Ans = "+" & Ans
-        Ans = Ans
 
         Return Ans
     End Function
@@ -1473,7 +1468,6 @@ Public Class Calc
             OutLSqrt \= GCF : OutRSqrt \= GCF
             Ans = n(OutLSqrt) & r(InLSqrt) & "/" & n(OutRSqrt)
             Ans = RMake(Ans)
-            Ans = Ans
         End If
         Return Ans
     End Function
@@ -1513,7 +1507,6 @@ Public Class Calc
             Ans = Term.Substring(Point)
         Else : Ans = ""
         End If
-        Ans = Ans
         Return Ans
     End Function
 
